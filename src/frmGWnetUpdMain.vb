@@ -660,7 +660,7 @@ Public Class frmGWnetUpdMain
             End If
 
             Dim mCol As Integer = 0
-            With ProgramsGridView.Columns("VerPrograma")
+            With ProgramsGridView.Columns("verprograma")
                 .DisplayIndex = mCol
                 .Visible = True
                 .Width = 80
@@ -1029,7 +1029,7 @@ Public Class frmGWnetUpdMain
             End If
             lblQuePassa.Text = "Download " & vbNewLine & mVerZip
             lblQuePassa.Refresh()
-            My.Computer.Network.DownloadFile("http://updates.example/GW_Update/" & mVerZip, mCamíArxiuDescarregar, "YOUR_USERNAME", "YOUR_PASSWORD")
+            My.Computer.Network.DownloadFile(GetSetting("GWnetUpd", "Settings", "ServidorActualitzacions", "http://updates.example") & "/GW_Update/" & mVerZip, mCamíArxiuDescarregar, "YOUR_USERNAME", "YOUR_PASSWORD")
 
             'Descomprimim el fixer i eliminem el zip.
             If File.Exists(mCamíArxiuDescarregar) Then

@@ -10,7 +10,7 @@ Module modGWnetUpd
     Public pbLlicència As String()
     Public pbLlicenciaNet As String = ""
 
-    Public pbMySqlServer As String = "db.example"
+    Public pbMySqlServer As String = GetSetting("GWnetUpd", "Settings", "ServidorMySql", "db.example")
     Public pbMySqlDatabase As String = "gemwin_gemwin"
     Public pbMySqlUsuari As String = "app_user"
     Public pbMySqlParaulaDePas As String = "<password>"

@@ -1,0 +1,3 @@
+Public Class frmGWnetUpdComprova
+
+End Class
