@@ -46,7 +46,6 @@ Module Ui
         Next
     End Sub
 
-    ' Empties the database, runs the given SQL on it and lays the installed programs beside the exe.
     Function Sql(text As String) As String
         Dim p = Process.Start(New ProcessStartInfo("mariadb", "-N -B gemwin_gemwin") With {.RedirectStandardInput = True, .RedirectStandardOutput = True, .UseShellExecute = False})
         p.StandardInput.Write(text)
@@ -56,6 +55,7 @@ Module Ui
         Return out.Trim()
     End Function
 
+    ' Empties the database, runs the given SQL on it and lays the installed programs beside the exe.
     Sub Reset(Optional rows As String = "")
         Sql("delete from empreses; delete from llicencies; delete from actualitzacions; delete from versions;" &
             "insert into versions (VerPrograma, VerVersio, VerZip, VerDisponible) values ('GemWin','02.00.00','GemWin_2.zip',1),('GemWin','03.00.00','GemWin_3.zip',0),('GemCar','2.0.0.0','GemCar_2.zip',1),('SII','5.0.0.0','Sii_5.zip',1);" & rows)
