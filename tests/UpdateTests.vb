@@ -8,7 +8,6 @@ Public Class UpdateTests
     Private Shared Function Behind(programName As String, zip As String, ByRef f As frmGWnetUpdMain) As Long
         Reset(Rows)
         Serve()
-        File.Delete(Path.Combine(Www, "GW_Update", "GemCar_2.zip"))
         Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
         Directory.CreateDirectory(Path.Combine(Www, "new"))
         File.Copy(Program("2.0.0.0"), Path.Combine(Www, "new", "GemCar.exe"), True)
