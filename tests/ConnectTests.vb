@@ -41,8 +41,8 @@ Public Class ConnectTests
     Sub Connect_checks_the_licence(may As Integer, dbKey As String, dbNetKey As String, machineKey As String, netKey As String, expected As String)
         OnSta(Sub()
                   Reset(String.Format(Company, 1, 1, 0, 0, 0, 0) & String.Format(Licence, may, dbKey, dbNetKey))
+                  If machineKey <> "" Then Install(machineKey)
                   Dim f = Start(netKey:=netKey)
-                  f.txtLlicència.Text = machineKey
                   f.btnConectar.PerformClick()
                   Assert.Equal(expected, f.lblLlicUsuari.Text & "|" & f.lblLlicVal.Text)
                   Assert.Equal("", Rows(f))

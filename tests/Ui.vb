@@ -12,6 +12,7 @@ Module Ui
     Public ReadOnly Www As String = Path.Combine(Path.GetTempPath(), "gwnetupd-www")
     Private ReadOnly Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private mServer As Process
+    Private ReadOnly mKeys As New List(Of String)
 
     Sub OnSta(body As Action)
         Dim err As Exception = Nothing
@@ -29,6 +30,10 @@ Module Ui
                                  For Each fm In Application.OpenForms.Cast(Of Form).ToList()
                                      fm.Close()
                                  Next
+                                 For Each key In mKeys
+                                     Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(key, False)
+                                 Next
+                                 mKeys.Clear()
                                  t.Dispose()
                              End Sub)
         th.SetApartmentState(ApartmentState.STA)
@@ -43,6 +48,16 @@ Module Ui
                 Msgs.Add(If(fm.GetType().GetField("msgbox_text", Flags)?.GetValue(fm), fm.Name))
                 fm.DialogResult = Answer
             End If
+        Next
+    End Sub
+
+    ' Installs licence keys on this machine, one product each, where LlicènciaGW looks for them; OnSta removes them.
+    Sub Install(ParamArray keys As String())
+        For Each key In keys
+            mKeys.Add("SOFTWARE\Dravora Soft\Test " & mKeys.Count)
+            Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(mKeys.Last())
+                k.SetValue("Key", key)
+            End Using
         Next
     End Sub
 
