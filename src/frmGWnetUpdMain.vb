@@ -357,6 +357,8 @@ Public Class frmGWnetUpdMain
                         'la versió instal.lada
                         If zDescarregar(mVersióGemCarInstalada) Then
                             zGestionarResultats("OK")
+                        Else
+                            zGestionarResultats("NOK")
 
                         End If
 
@@ -400,6 +402,7 @@ Public Class frmGWnetUpdMain
             lblQuePassa.Text = IIf(mIdioma = "CA", "Obrint connexió MySql", "Abriendo conexión MySQL")
             lblQuePassa.Refresh()
 
+            If mMySqlConn IsNot Nothing Then TancarMySQL()
             mMySqlConn = New MySqlConnection
             mMySqlConn.ConnectionString = pbMySqlConnectionString
             mMySqlConn.Open()
@@ -652,6 +655,7 @@ Public Class frmGWnetUpdMain
 
             Dim mDataTable As New DataTable
             mDataCmd.Fill(mDataTable)
+            mMySqlDataConn.Close()
             ProgramsGridView.DataSource = mDataTable
 
             If ProgramsGridView.Columns("VersióLocal") Is Nothing Then
@@ -959,7 +963,7 @@ Public Class frmGWnetUpdMain
         '------------------------------------------------------------------------------------------------------------
         Dim mMsg As String
 
-        If mVersióDisponible > xVersióInstalada Then
+        If New Version(mVersióDisponible) > New Version(xVersióInstalada) Then
             mMsg = IIf(mIdioma = "CA", "Hi ha disponible una versió més moderna.", "Está disponible una versión más moderna.")
         Else
             mMsg = IIf(mIdioma = "CA", "Ja teniu instal·lada la versió més moderna.", "Ya tiene instalada la versió más moderna.")

@@ -9,8 +9,8 @@ Module modFuncions
     Public Function aSqlDate(xDate As Date, Optional xNullSiDataBuida As Boolean = True) As String
 
         ' Dates equal to the empty-date sentinel pbDataBuida are written as SQL NULL, not as a
-        ' date literal.
-        If xDate = pbDataBuida Then
+        ' date literal, unless xNullSiDataBuida is False.
+        If xNullSiDataBuida And xDate = pbDataBuida Then
             aSqlDate = "NULL"
         Else
             aSqlDate = Format(xDate, "#MM/dd/yyyy#")

@@ -82,6 +82,7 @@ Module modGWnetUpd
         Catch ex As Exception
             ' Any failure shows a message and the sub returns normally, so the caller cannot tell
             ' a download failed. The local file may already exist and be partly written.
+            If xResposta IsNot Nothing Then xResposta.Close()
             MsgBox(ex.Message)
         End Try
 
@@ -89,8 +90,8 @@ Module modGWnetUpd
 
 
     ''' <summary>
-    ''' Every entry is written straight into directorio with its folder path dropped, so entries
-    ''' with the same file name overwrite each other.
+    ''' Every file entry is written straight into directorio with its folder path dropped, so entries
+    ''' with the same file name overwrite each other. Folder entries are skipped.
     ''' </summary>
     Public Sub Descomprimir(directorio As String, Optional zipFic As String = "", Optional eliminar As Boolean = False, Optional renombrar As Boolean = False)
 
@@ -127,6 +128,8 @@ Module modGWnetUpd
                     '''' Forzamos la salida.
                     Exit While
                 End If
+
+                If objZipEntry.IsDirectory Then Continue While
 
                 ' Ruta de salida
                 sDirectorioSalida = directorio & "\" & System.IO.Path.GetFileName(objZipEntry.Name)
@@ -181,6 +184,8 @@ Module modGWnetUpd
             End If
 
         Catch ex As System.Exception
+            If streamWriter IsNot Nothing Then streamWriter.Close()
+            If strmZipInputStream IsNot Nothing Then strmZipInputStream.Close()
             ''''' Mostrar por pantalla
             MsgBox(ex.Message)
         End Try

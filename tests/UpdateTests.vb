@@ -11,7 +11,9 @@ Public Class UpdateTests
         Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip()
         Directory.CreateDirectory(Path.Combine(Www, "new"))
         File.Copy(Program("2.0.0.0"), Path.Combine(Www, "new", "GemCar.exe"), True)
-        fz.CreateZip(Path.Combine(Www, "GW_Update", "GemCar_2.zip"), Path.Combine(Www, "new"), False, "")
+        Directory.CreateDirectory(Path.Combine(Www, "new", "Informes"))
+        fz.CreateEmptyDirectories = True
+        fz.CreateZip(Path.Combine(Www, "GW_Update", "GemCar_2.zip"), Path.Combine(Www, "new"), True, "")
         f = Start()
         f.btnConectar.PerformClick()
         SetField(f, "mPrograma", programName)
