@@ -47,7 +47,7 @@ Public Class frmGWnetUpdMain
 
 #End Region
 
-    Dim mMySqOberta As Boolean
+    Dim mMySqlOberta As Boolean
     Dim msgBackUp0 As String
     Dim msgDwnCancUsr As String
     Dim msgDwnZip0 As String
@@ -63,7 +63,7 @@ Public Class frmGWnetUpdMain
     Dim msgErrorGeneric As String
     Dim msgOK As String
 
-    Private Sub frmGwRepUpdMain_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub frmGWnetUpdMain_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         '-------------------------------------------------------------------------
         'Quan el formulari es carrega del tot i ja està inicialitzat i visible
         '-------------------------------------------------------------------------
@@ -102,7 +102,7 @@ Public Class frmGWnetUpdMain
         'Quan es tanca el formulari, serà només quan sortim del programa
         '-------------------------------------------------------------------------
         Try
-            If mMySqOberta Then
+            If mMySqlOberta Then
                 TancarMySQL()
             End If
 
@@ -131,7 +131,7 @@ Public Class frmGWnetUpdMain
 
     End Sub
 
-    Private Sub frmGwRepUpdMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmGWnetUpdMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '-------------------------------------------------------------------------
         'Càrrega del formulari
         '-------------------------------------------------------------------------
@@ -141,7 +141,7 @@ Public Class frmGWnetUpdMain
             mHiHaMySql = True
             RegistreMySQL("MySQL")
             mHiHaMySql = False
-            mMySqOberta = False
+            mMySqlOberta = False
             mVersionsTotes = False
 
             'Deixem l'altura al mínim.
@@ -775,7 +775,7 @@ Public Class frmGWnetUpdMain
     Private Sub btnConectar_Click(sender As Object, e As EventArgs) Handles btnConectar.Click
         'Controls la Connexió
         Try
-            mMySqOberta = True
+            mMySqlOberta = True
             mVersionsTotes = False
 
             chkSeleccio.Checked = True
@@ -1145,7 +1145,7 @@ Public Class frmGWnetUpdMain
 
     End Function
 
-    Private Sub dgv1_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles ProgramsGridView.CellEnter
+    Private Sub ProgramsGridView_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles ProgramsGridView.CellEnter
         'S'ha entrat a la línia del grid, tornem a mostrar el botó de les actualitzacions.
         Try
             btnActualitzar.Visible = False
